@@ -1,0 +1,184 @@
+''' <summary>
+''' Same as ShortDatewT, but the time is always shown as 24-hour HH:mm and the feature is controlled
+''' by the "sdmt" setting.
+''' </summary>
+Public Class ShortDatewMT
+    Dim h1 As Integer
+    Dim h2 As Integer
+    Dim h3 As Integer
+    Dim tm1 As String
+    Dim tm2 As String
+    Dim tm3 As String
+    Dim tex1 As String
+    Dim tex2 As String
+    Dim tex3 As String
+    Dim tt1 As String
+    Dim tt2 As String
+    Dim tt3 As String
+    Dim lent1 As Short
+    Dim lent2 As Short
+    Dim lent3 As Short
+    Dim rec As RECT
+    Dim hwnd1 As Long
+    Dim hwnd2 As Long
+    Dim hwnd3 As Long
+    Dim x As Integer
+
+    Declare Function GetWindowText Lib "user32" Alias "GetWindowTextA" (ByVal hwnd As Integer, ByVal lpString As String, ByVal cch As Integer) As Integer
+    Declare Function SetWindowText Lib "user32" Alias "SetWindowTextA" (ByVal hwnd As Integer, ByVal lpString As String) As Integer
+    Declare Function GetForegroundWindow Lib "user32" Alias "GetForegroundWindow" () As Integer
+    Private Declare Function FindWindowEx Lib "user32" Alias "FindWindowExA" (ByVal hWnd1 As Long, ByVal hWnd2 As Long, ByVal lpsz1 As String, ByVal lpsz2 As String) As Long
+    Declare Function IsIconic Lib "user32" Alias "IsIconic" (ByVal hwnd As Integer) As Integer
+    Declare Function GetClientRect Lib "user32" Alias "GetClientRect" (ByVal hwnd As Integer, ByRef lpRect As RECT) As Integer
+    Private Declare Sub Sleep Lib "kernel32" Alias "Sleep" (ByVal dwMilliseconds As Long)
+
+    Dim RegKey As Microsoft.Win32.RegistryKey
+    Dim windowwidth As Integer
+    ''' <summary>
+    ''' Field order follows GetClientRect's left, top, right, bottom layout. The width math depends
+    ''' on that order.
+    ''' </summary>
+    Public Structure RECT
+        Public theTop As Integer
+        Public theRight As Integer
+        Public theLeft As Integer
+        Public theBottom As Integer
+    End Structure
+
+    Public Sub New()
+        MyBase.New()
+
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+    End Sub
+
+    Private Sub ShortDatewMT_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Me.WindowState = System.Windows.Forms.FormWindowState.Minimized
+
+        ' The buffers hold 255 characters plus a terminator.
+        tex1 = New String(" "c, 256)
+        tex2 = New String(" "c, 256)
+        tex3 = New String(" "c, 256)
+        hwnd1 = FindWindowEx(0, 0, vbNullString, vbNullString)
+        ' HH:mm ignores the culture's short time pattern, giving for example "14:05".
+        tt1 = Format(Now, "Short Date") & "        " & Format(Now, "HH:mm")
+        x = 1
+    End Sub
+    Private Sub Timer1_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timer1.Tick
+        hwnd2 = FindWindowEx(0, 0, vbNullString, vbNullString)
+        tt2 = Format(Now, "Short Date") & "        " & Format(Now, "HH:mm")
+        If x = 1 Then
+            Call Display()
+            x = 2
+        End If
+        ' Keeps the zero-opacity form from being restored.
+        Me.WindowState = System.Windows.Forms.FormWindowState.Minimized
+
+        If tt1 <> tt2 Then
+            ' Refreshing needs 550 pixels against 500 for the first stamp, which prevents flicker
+            ' near the limit.
+            If windowwidth >= 550 AndAlso lent1 <= 40 Then
+                lent2 = GetWindowText(h2, tex2, 256)
+                tm2 = Microsoft.VisualBasic.Strings.Left(tex2, lent2)
+                ' The new stamp is written only while the title still carries the old suffix.
+                If tm2 = tm1 & "                    " & tt3 Then
+                    tt3 = Format(Now, "Short Date") & "        " & Format(Now, "HH:mm")
+                    tm2 = tm3 & "                    " & tt3
+                    SetWindowText(h1, tm2)
+                End If
+                tt1 = Format(Now, "Short Date") & "        " & Format(Now, "HH:mm")
+                tt2 = Format(Now, "Short Date") & "        " & Format(Now, "HH:mm")
+            End If
+        End If
+        RegKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Garlarix\Tray Folder\Settings")
+        ' An absent value reads as 0.0 and closes the form.
+        Dim regValue As Object = RegKey.GetValue("sdmt", 0.0)
+        If regValue = 0 Then
+            SetWindowText(h1, tm1)
+            Me.Hide()
+            Me.Close()
+        End If
+        Call CheckTheWidth()
+        ' Focus has left h1. Its original title is put back, and on the next tick Display stamps
+        ' the new window.
+        If h1 <> h2 Then
+            lent1 = GetWindowText(h1, tex1, 256)
+            tm1 = Microsoft.VisualBasic.Strings.Left(tex1, lent1)
+            tt3 = Format(Now, "Short Date") & "        " & Format(Now, "HH:mm")
+            If tm1 = tm3 & "                    " & tt3 Then
+                SetWindowText(h1, tm3)
+            End If
+            h1 = 0
+            x = 1
+        End If
+        ' The first top-level window changed, which means the z-order moved.
+        If hwnd1 <> hwnd2 Then
+            h2 = GetForegroundWindow()
+            If IsIconic(h2) Then Exit Sub
+            lent2 = GetWindowText(h2, tex2, 256)
+            tm2 = Microsoft.VisualBasic.Strings.Left(tex2, lent2)
+            If h1 = h2 Then
+                If tm2 = tm1 & "                    " & tt3 Then
+                    hwnd1 = FindWindowEx(0, 0, vbNullString, vbNullString)
+                    hwnd2 = FindWindowEx(0, 0, vbNullString, vbNullString)
+                    Exit Sub
+                ElseIf tm2 <> tm1 & "                    " & tt3 Then
+                    tm2 = tm2 & "                    " & tt3
+                    hwnd1 = FindWindowEx(0, 0, vbNullString, vbNullString)
+                    hwnd2 = FindWindowEx(0, 0, vbNullString, vbNullString)
+                End If
+            End If
+            x = 1
+        End If
+    End Sub
+    ''' <summary>
+    ''' Records the original title in tm3, then appends the stamp if the window is wide enough.
+    ''' </summary>
+    Private Sub Display()
+        h1 = GetForegroundWindow()
+        If IsIconic(h1) Then Exit Sub
+        lent1 = GetWindowText(h1, tex1, 256)
+        GetClientRect(h1, rec)
+        tm1 = Microsoft.VisualBasic.Strings.Left(tex1, lent1)
+        tm3 = tm1
+        ' The right edge minus the top edge, which is 0 for a client rectangle, gives the client
+        ' width.
+        windowwidth = rec.theLeft - rec.theRight
+        ' Long titles over 40 characters are left unchanged.
+        If windowwidth >= 500 AndAlso lent1 <= 40 Then
+            tt3 = Format(Now, "Short Date") & "        " & Format(Now, "HH:mm")
+            tm2 = tm1 & "                    " & tt3
+            SetWindowText(h1, tm2)
+            tm3 = tm1
+            x = 2
+        End If
+
+        hwnd1 = FindWindowEx(0, 0, vbNullString, vbNullString)
+        hwnd2 = FindWindowEx(0, 0, vbNullString, vbNullString)
+        tt1 = Format(Now, "Short Date") & "        " & Format(Now, "HH:mm")
+        tt2 = Format(Now, "Short Date") & "        " & Format(Now, "HH:mm")
+        ' Equal handles keep the next tick from detecting a focus change.
+        h1 = GetForegroundWindow()
+        h2 = GetForegroundWindow()
+    End Sub
+    ''' <summary>
+    ''' Strips the stamp from a foreground window narrower than 500 pixels. At exactly 500 nothing
+    ''' changes.
+    ''' </summary>
+    Private Sub CheckTheWidth()
+        h2 = GetForegroundWindow()
+        If IsIconic(h2) Then Exit Sub
+        lent2 = GetWindowText(h2, tex2, 256)
+        GetClientRect(h2, rec)
+        tm2 = Microsoft.VisualBasic.Strings.Left(tex2, lent2)
+        Dim l As Integer = rec.theLeft - rec.theRight
+        If l > 500 Then Exit Sub
+        If l < 500 Then
+            If tm2 = tm1 & "                    " & tt3 Then
+                SetWindowText(h2, tm1)
+                x = 1
+            End If
+        End If
+    End Sub
+End Class
