@@ -452,6 +452,35 @@ ref string lpDirectory, int nShowCmd);
 			Application.Run(new LoginForm());
 		}
 		//--------------------------------------------------------------------------------
+		private void Login_Load(object eventSender, System.EventArgs eventArgs)
+		{
+			this.Hide();
+			if (Information.UBound(System.Diagnostics.Process.GetProcessesByName(System.Diagnostics.Process.GetCurrentProcess().ProcessName)) > 0)
+			{
+				Interaction.MsgBox("This program is already running !", MsgBoxStyle.Critical, "Fallout[tf2]");
+				ProjectData.EndApp();
+			}
+			var softwareKey1 = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\\Titlebar\\Tray Folder\\Settings", true);
+			if (softwareKey1 == null)
+			{
+				Interaction.MsgBox("On the program's first run use the Start Menu's Tray Folder shortcut.", MsgBoxStyle.Information);
+				ProjectData.EndApp();
+			}
+			if (Operators.ConditionalCompareObjectEqual(softwareKey1.GetValue("tf04"), null, false))
+			{
+				Interaction.MsgBox("You need to create a password before using the 'Run' commands.", MsgBoxStyle.Information);
+				ProjectData.EndApp();
+			}
+			this.VerifyPassword.Visible = false;
+			this.Label1.Visible = true;
+			this.Label2.Visible = false;
+			this.CmdOK.Visible = true;
+			this.CmdOK2.Visible = false;
+			this.Password.Text = "";
+			this.Password.Visible = true;
+		}
+
+		//--------------------------------------------------------------------------------
 
 		private void CmdCancel_Click(object eventSender, System.EventArgs eventArgs)
 		{

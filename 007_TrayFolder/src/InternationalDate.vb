@@ -46,7 +46,7 @@ Public Class InternationalDate
     Declare Function GetForegroundWindow Lib "user32" Alias "GetForegroundWindow" () As Integer
     Private Declare Function FindWindowEx Lib "user32" Alias "FindWindowExA" _
     (ByVal hWnd1 As Long, ByVal hWnd2 As Long, _
-     ByVal lpsz1 As String, ByVal lpsz2 As String) _
+     <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpsz1 As String, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpsz2 As String) _
      As Long
     Declare Function IsIconic Lib "user32" (ByVal hwnd As Int32) As Int32
     Declare Function GetClientRect Lib "user32" (ByVal hwnd As Integer, ByRef lpRect As RECT) As Integer

@@ -15,8 +15,8 @@ Public Class Notifier
         Me.textBoxDelayStaying.Text = "2000"
         Me.textBoxDelayHiding.Text = "500"
         Me.taskbarNotifier1 = New TaskBarNotifier()
-        Me.taskbarNotifier1.SetBackgroundBitmap(New System.Drawing.Bitmap(System.Windows.Forms.Application.StartupPath + "\Notifier\skin.bmp"), System.Drawing.Color.FromArgb(255, 0, 255))
-        Me.taskbarNotifier1.SetCloseBitmap(New System.Drawing.Bitmap(System.Windows.Forms.Application.StartupPath + "\Notifier\close.bmp"), System.Drawing.Color.FromArgb(255, 0, 255), New System.Drawing.Point(127, 8))
+        Me.taskbarNotifier1.SetBackgroundBitmap(New System.Drawing.Bitmap(IO.Path.Combine(System.Windows.Forms.Application.StartupPath, "Notifier", "skin.bmp")), System.Drawing.Color.FromArgb(255, 0, 255))
+        Me.taskbarNotifier1.SetCloseBitmap(New System.Drawing.Bitmap(IO.Path.Combine(System.Windows.Forms.Application.StartupPath, "Notifier", "close.bmp")), System.Drawing.Color.FromArgb(255, 0, 255), New System.Drawing.Point(127, 8))
         Me.taskbarNotifier1.TitleRectangle = New System.Drawing.Rectangle(40, 9, 70, 25)
         Me.taskbarNotifier1.TextRectangle = New System.Drawing.Rectangle(8, 41, 133, 68)
     End Sub
