@@ -1,0 +1,151 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Threading
+Imports Microsoft.Win32
+
+''' <summary>
+''' Runs a program of the suite in a process of its own, as a person would use it:
+''' "VbTests.exe PROGRAM.exe [ARGS] -- [STEPS]" calls the program's Main, prints the text of each
+''' message box as "MSG text" and closes it, and carries out the steps in turn, those given and
+''' then those read from standard input: "Name=text" types into the control of that name (or
+''' moves the slider), "Name" clicks it, "Key\Path\value=text" sets a value under HKCU. It prints
+''' "DONE" when Main returns; when nothing has happened for RUNNER_IDLE ms (2000) it prints
+''' "OPEN name: texts" for each form still shown and ends.
+''' </summary>
+Public Module Runner
+
+    Private LastEvent As Date = Now
+
+    Public Sub Main(ByVal args() As String)
+        Dim split As Integer = Array.IndexOf(args, "--")
+        If split < 0 Then split = args.Length
+        Dim programArgs() As String = args.Skip(1).Take(split - 1).ToArray()
+        Dim steps As New Queue(Of String)(args.Skip(split + 1))
+        Dim reader As New Thread(Sub() Read(steps))
+        reader.IsBackground = True
+        reader.Start()
+        Dim entry As MethodInfo = Assembly.LoadFrom(args(0)).EntryPoint
+        Dim watcher As New Thread(Sub() Watch(steps))
+        watcher.IsBackground = True
+        watcher.Start()
+        entry.Invoke(Nothing, If(entry.GetParameters().Length = 0, Nothing, New Object() {programArgs}))
+        Console.WriteLine("DONE")
+    End Sub
+
+    Private Sub Read(ByVal steps As Queue(Of String))
+        Dim line As String = Console.ReadLine()
+        Do While line IsNot Nothing
+            SyncLock steps
+                steps.Enqueue(line)
+            End SyncLock
+            line = Console.ReadLine()
+        Loop
+    End Sub
+
+    Private Sub Watch(ByVal steps As Queue(Of String))
+        Dim idle As Integer = CInt(If(Environment.GetEnvironmentVariable("RUNNER_IDLE"), "2000"))
+        Dim closed As New HashSet(Of Form)
+        Do
+            Thread.Sleep(100)
+            Dim forms As Form() = Application.OpenForms.Cast(Of Form)().ToArray()
+            For Each f As Form In forms
+                If f.GetType().Name = "MessageBoxForm" AndAlso closed.Add(f) Then
+                    Dim text As String = CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
+                    Console.WriteLine("MSG " & text.Replace(vbCr, "").Replace(vbLf, " "))
+                    f.BeginInvoke(New MethodInvoker(AddressOf f.Close))
+                    LastEvent = Now
+                End If
+            Next
+            SyncLock steps
+                If steps.Count > 0 AndAlso TryStep(forms, steps.Peek()) Then
+                    steps.Dequeue()
+                    LastEvent = Now
+                ElseIf steps.Count = 0 AndAlso (Now - LastEvent).TotalMilliseconds > idle Then
+                    For Each f As Form In forms
+                        If f.Visible Then Console.WriteLine("OPEN " & f.Name & ": " & f.Text & String.Concat(f.Controls.Cast(Of Control)().Select(Function(c) " | " & c.Text)))
+                    Next
+                    Environment.Exit(0)
+                End If
+            End SyncLock
+        Loop
+    End Sub
+
+    ' Carries out one step on the first shown form that has a shown control of that name.
+    Private Function TryStep(ByVal forms As Form(), ByVal [step] As String) As Boolean
+        Dim name As String = [step].Split("="c)(0)
+        If name.Contains("\") Then
+            Using key As RegistryKey = Registry.CurrentUser.CreateSubKey(Path.GetDirectoryName(name.Replace("\", "/")).Replace("/", "\"))
+                key.SetValue(Path.GetFileName(name.Replace("\", "/")), [step].Substring(name.Length + 1))
+            End Using
+            Return True
+        End If
+        For Each f As Form In forms
+            Dim done As Boolean = CBool(f.Invoke(New Func(Of Boolean)(
+                Function()
+                    Dim found As Control() = f.Controls.Find(name, True)
+                    If Not f.Visible OrElse found.Length = 0 OrElse Not found(0).Visible Then Return False
+                    If TypeOf found(0) Is TrackBar Then
+                        CType(found(0), TrackBar).Value = CInt([step].Substring(name.Length + 1))
+                        GetType(TrackBar).GetMethod("OnScroll", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(found(0), New Object() {EventArgs.Empty})
+                    ElseIf [step].Contains("=") Then
+                        found(0).Text = [step].Substring(name.Length + 1)
+                    Else
+                        CType(found(0), Button).PerformClick()
+                    End If
+                    Return True
+                End Function)))
+            If done Then Return True
+        Next
+        Return False
+    End Function
+
+    ''' <summary>Starts a program through this runner in the folder given, in a new process.</summary>
+    Public Function Start(ByVal folder As String, ByVal program As String, ParamArray args() As String) As Process
+        Dim info As New ProcessStartInfo("mono", """" & Assembly.GetExecutingAssembly().Location & """ """ & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, program) & """ " & String.Join(" ", args.Select(Function(a) """" & a & """")))
+        info.UseShellExecute = False
+        info.RedirectStandardInput = True
+        info.RedirectStandardOutput = True
+        info.WorkingDirectory = folder
+        Return Process.Start(info)
+    End Function
+
+    ''' <summary>Waits for a program started by Start to end and returns what it printed.</summary>
+    Public Function Finish(ByVal p As Process) As String
+        p.StandardInput.Close()
+        Dim output As String = p.StandardOutput.ReadToEnd()
+        p.WaitForExit()
+        Return output
+    End Function
+
+    ''' <summary>Starts a program through this runner and returns what it printed when it ended.</summary>
+    Public Function Run(ByVal folder As String, ByVal program As String, ParamArray args() As String) As String
+        Return Finish(Start(folder, program, args))
+    End Function
+
+    ''' <summary>A new empty working folder.</summary>
+    Public Function NewFolder() As String
+        Dim folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Directory.CreateDirectory(folder)
+        Return folder
+    End Function
+
+    ''' <summary>Sets a value under HKCU (Nothing deletes the whole key), closing the key so
+    ''' that other processes see it.</summary>
+    Public Sub SetValue(ByVal key As String, ByVal name As String, ByVal value As Object)
+        If value Is Nothing Then
+            Registry.CurrentUser.DeleteSubKeyTree(key, False)
+            Return
+        End If
+        Using k As RegistryKey = Registry.CurrentUser.CreateSubKey(key)
+            k.SetValue(name, value)
+        End Using
+    End Sub
+
+    ''' <summary>Reads a value under HKCU afresh (Nothing where it is missing).</summary>
+    Public Function GetValue(ByVal key As String, ByVal name As String) As Object
+        Using k As RegistryKey = Registry.CurrentUser.OpenSubKey(key)
+            Return If(k Is Nothing, Nothing, k.GetValue(name))
+        End Using
+    End Function
+
+End Module
