@@ -8,6 +8,7 @@ Public Class B0
 
     Public Sub New()
         Me.A1 = New System.Windows.Forms.ProgressBar
+        Me.A1.Name = "A1"
         Me.A1.Location = New System.Drawing.Point(12, 12)
         Me.A1.Size = New System.Drawing.Size(300, 23)
         Me.A1.Minimum = 0

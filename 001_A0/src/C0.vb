@@ -11,6 +11,8 @@ Public Class C0
     Public Sub New()
         Me.B2 = New System.Windows.Forms.Label
         Me.C2 = New System.Windows.Forms.Button
+        Me.B2.Name = "B2"
+        Me.C2.Name = "C2"
         Me.B2.Location = New System.Drawing.Point(12, 12)
         Me.B2.Size = New System.Drawing.Size(360, 90)
         Me.C2.Location = New System.Drawing.Point(150, 110)

@@ -9,6 +9,7 @@ Public Class MainForm
 
     Public Sub New(ByVal Opened As Boolean, ByVal LongPath As String)
         Me.PathLabel = New System.Windows.Forms.Label
+        Me.PathLabel.Name = "PathLabel"
         Me.PathLabel.Dock = System.Windows.Forms.DockStyle.Fill
         Me.PathLabel.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         Me.PathLabel.Text = LongPath

@@ -48,6 +48,13 @@ Public Module Runner
         Do
             Thread.Sleep(100)
             Dim forms As Form() = Application.OpenForms.Cast(Of Form)().ToArray()
+            ' A program busy on its own thread is not idle.
+            Dim asked As Date = Now
+            Try
+                If forms.Length > 0 Then forms(0).Invoke(New MethodInvoker(Sub() LastEvent = LastEvent))
+            Catch ex As Exception
+            End Try
+            If (Now - asked).TotalMilliseconds > 200 Then LastEvent = Now
             For Each f As Form In forms
                 If f.GetType().Name = "MessageBoxForm" AndAlso closed.Add(f) Then
                     Dim text As String = CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
@@ -84,14 +91,7 @@ Public Module Runner
                 Function()
                     Dim found As Control() = f.Controls.Find(name, True)
                     If Not f.Visible OrElse found.Length = 0 OrElse Not found(0).Visible Then Return False
-                    If TypeOf found(0) Is TrackBar Then
-                        CType(found(0), TrackBar).Value = CInt([step].Substring(name.Length + 1))
-                        GetType(TrackBar).GetMethod("OnScroll", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(found(0), New Object() {EventArgs.Empty})
-                    ElseIf [step].Contains("=") Then
-                        found(0).Text = [step].Substring(name.Length + 1)
-                    Else
-                        CType(found(0), Button).PerformClick()
-                    End If
+                    f.BeginInvoke(New MethodInvoker(Sub() Act(found(0), [step].Substring(name.Length))))
                     Return True
                 End Function)))
             If done Then Return True
@@ -99,9 +99,21 @@ Public Module Runner
         Return False
     End Function
 
+    ' Run apart from the check, so that a modal message that the action opens does not hold up the watcher.
+    Private Sub Act(ByVal control As Control, ByVal value As String)
+        If TypeOf control Is TrackBar Then
+            CType(control, TrackBar).Value = CInt(value.Substring(1))
+            GetType(TrackBar).GetMethod("OnScroll", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control, New Object() {EventArgs.Empty})
+        ElseIf value.StartsWith("=") Then
+            control.Text = value.Substring(1)
+        Else
+            CType(control, Button).PerformClick()
+        End If
+    End Sub
+
     ''' <summary>Starts a program through this runner in the folder given, in a new process.</summary>
     Public Function Start(ByVal folder As String, ByVal program As String, ParamArray args() As String) As Process
-        Dim info As New ProcessStartInfo("mono", """" & Assembly.GetExecutingAssembly().Location & """ """ & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, program) & """ " & String.Join(" ", args.Select(Function(a) """" & a & """")))
+        Dim info As New ProcessStartInfo("mono", """" & Assembly.GetExecutingAssembly().Location & """ """ & Path.Combine(Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location), program) & """ " & String.Join(" ", args.Select(Function(a) """" & a & """")))
         info.UseShellExecute = False
         info.RedirectStandardInput = True
         info.RedirectStandardOutput = True
