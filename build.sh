@@ -12,4 +12,4 @@ for lib in kernel32:006_a shell32:007_TrayFolder user32:007_TrayFolder; do
 done
 [ "$1" = "--no-test" ] && exit 0
 runner=$(find ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net452 -name xunit.console.exe)
-HOME=$(mktemp -d) mono "$runner" tests/VbTests/$out/VbTests.exe tests/CsTests/$out/CsTests.dll -parallel none -noappdomain
+HOME=$(mktemp -d) mono "$runner" tests/VbTests/$out/VbTests.exe tests/CsTests/$out/CsTests.dll -parallel none -noshadow

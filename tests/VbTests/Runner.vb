@@ -113,7 +113,7 @@ Public Module Runner
 
     ''' <summary>Starts a program through this runner in the folder given, in a new process.</summary>
     Public Function Start(ByVal folder As String, ByVal program As String, ParamArray args() As String) As Process
-        Dim info As New ProcessStartInfo("mono", """" & Assembly.GetExecutingAssembly().Location & """ """ & Path.Combine(Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location), program) & """ " & String.Join(" ", args.Select(Function(a) """" & a & """")))
+        Dim info As New ProcessStartInfo("mono", """" & Assembly.GetExecutingAssembly().Location & """ """ & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, program) & """ " & String.Join(" ", args.Select(Function(a) """" & a & """")))
         info.UseShellExecute = False
         info.RedirectStandardInput = True
         info.RedirectStandardOutput = True
