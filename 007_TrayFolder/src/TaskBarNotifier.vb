@@ -24,7 +24,7 @@ Public Class TaskBarNotifier
         Me.StartPosition = FormStartPosition.Manual
         Me.ShowInTaskbar = False
         Me.TopMost = True
-        Me.Text = "TaskBarNotifier"
+        Me.Name = "TaskBarNotifier"
         MoveTimer.Interval = 10
     End Sub
 
@@ -42,6 +42,7 @@ Public Class TaskBarNotifier
 
     Public Overloads Sub Show(ByVal title As String, ByVal content As String, ByVal showMs As Integer, ByVal stayMs As Integer, ByVal hideMs As Integer)
         TitleText = title
+        Me.Text = title
         ContentText = content
         ShowingDelay = Math.Max(1, showMs)
         StayingDelay = Math.Max(0, stayMs)

@@ -15,6 +15,7 @@ Imports Microsoft.Win32
 Public Module Runner
 
     Private LastEvent As Date = Now
+    Private Busy As Boolean
 
     Public Sub Main(ByVal args() As String)
         Dim split As Integer = Array.IndexOf(args, "--")
@@ -64,7 +65,10 @@ Public Module Runner
                 End If
             Next
             SyncLock steps
-                If steps.Count > 0 AndAlso TryStep(forms, steps.Peek()) Then
+                Dim boxOpen As Boolean = forms.Any(Function(f) f.GetType().Name = "MessageBoxForm" AndAlso Not f.IsDisposed)
+                If boxOpen OrElse Busy Then
+                    LastEvent = Now
+                ElseIf steps.Count > 0 AndAlso TryStep(forms, steps.Peek()) Then
                     steps.Dequeue()
                     LastEvent = Now
                 ElseIf steps.Count = 0 AndAlso (Now - LastEvent).TotalMilliseconds > idle Then
@@ -90,7 +94,8 @@ Public Module Runner
             Dim done As Boolean = CBool(f.Invoke(New Func(Of Boolean)(
                 Function()
                     Dim found As Control() = f.Controls.Find(name, True)
-                    If Not f.Visible OrElse found.Length = 0 OrElse Not found(0).Visible Then Return False
+                    If Not f.Visible OrElse f.Opacity < 1 OrElse found.Length = 0 OrElse Not found(0).Visible Then Return False
+                    Busy = True
                     f.BeginInvoke(New MethodInvoker(Sub() Act(found(0), [step].Substring(name.Length))))
                     Return True
                 End Function)))
@@ -99,7 +104,8 @@ Public Module Runner
         Return False
     End Function
 
-    ' Run apart from the check, so that a modal message that the action opens does not hold up the watcher.
+    ' Run apart from the check, so that a modal message that the action opens does not hold up
+    ' the watcher; the next step waits until this one has returned.
     Private Sub Act(ByVal control As Control, ByVal value As String)
         If TypeOf control Is TrackBar Then
             CType(control, TrackBar).Value = CInt(value.Substring(1))
@@ -109,6 +115,7 @@ Public Module Runner
         Else
             CType(control, Button).PerformClick()
         End If
+        Busy = False
     End Sub
 
     ''' <summary>Starts a program through this runner in the folder given, in a new process.</summary>
