@@ -1,0 +1,67 @@
+Imports Xunit
+Imports VbTests.Runner
+
+Public Class DateFormTests
+
+    Private Shared Function Sh(ByVal command As String, ByVal args As String) As String
+        Dim info As New ProcessStartInfo(command, args)
+        info.UseShellExecute = False
+        info.RedirectStandardOutput = True
+        Using p As Process = Process.Start(info)
+            Dim output As String = p.StandardOutput.ReadToEnd().Trim()
+            p.WaitForExit()
+            Return output
+        End Using
+    End Function
+
+    ' Waits up to ten seconds for the window's title to be the one expected.
+    Private Shared Sub WaitTitle(ByVal window As String, ByVal expected As Func(Of String))
+        Dim title As String = ""
+        For i As Integer = 1 To 100
+            title = Sh("xdotool", "getwindowname " & window)
+            If title = expected() Then Return
+            Threading.Thread.Sleep(100)
+        Next
+        Assert.Equal(expected(), title)
+    End Sub
+
+    <Theory>
+    <InlineData("InternationalDate", "Software\Titlebar\Tray Folder\Settings", "id", "yyyy-MM-dd", "")>
+    <InlineData("LongDate", "Software\Titlebar\Tray Folder\Settings", "ld", "Long Date", "")>
+    <InlineData("LongDatewMT", "Software\Titlebar\Tray Folder\Settings", "ldmt", "Long Date", "HH:mm")>
+    <InlineData("ShortDatewT", "Software\Garlarix\Tray Folder\Settings", "sdt", "Short Date", "Short Time")>
+    <InlineData("ShortDatewMT", "Software\Garlarix\Tray Folder\Settings", "sdmt", "Short Date", "HH:mm")>
+    Public Sub TheDateStampsTheForegroundTitleAndComesOffAgain(ByVal form As String, ByVal key As String, ByVal value As String, ByVal dateFormat As String, ByVal timeFormat As String)
+        Dim stamped As Func(Of String, Func(Of String)) = Function(title) Function() title & New String(" "c, 20) & Format(Now, dateFormat) & If(timeFormat = "", "", "        " & Format(Now, timeFormat))
+        SetValue(key, value, "1")
+        Dim logos As New List(Of Process)
+        Dim windows As New List(Of String)
+        Try
+            For Each name As String In {"first", "second"}
+                logos.Add(Process.Start("xlogo", "-name " & name & " -geometry 600x400"))
+                windows.Add(Sh("xdotool", "search --sync --name ^" & name & "$"))
+            Next
+            Sh("xdotool", "windowfocus --sync " & windows(0))
+            Environment.SetEnvironmentVariable("RUNNER_IDLE", "600000")
+            Dim p As Process = Start(NewFolder(), "TrayFolder.exe", form)
+            Environment.SetEnvironmentVariable("RUNNER_IDLE", Nothing)
+            WaitTitle(windows(0), stamped("first"))
+
+            Sh("xdotool", "windowfocus --sync " & windows(1))
+            WaitTitle(windows(1), stamped("second"))
+            WaitTitle(windows(0), Function() "first")
+
+            Sh("xdotool", "windowsize --sync " & windows(1) & " 400 300")
+            WaitTitle(windows(1), Function() "second")
+
+            Sh("xdotool", "windowfocus --sync " & windows(0))
+            WaitTitle(windows(0), stamped("first"))
+            p.StandardInput.WriteLine(key & "\" & value & "=0")
+            WaitTitle(windows(0), Function() "first")
+            Assert.Equal("DONE" & vbLf, Finish(p))
+        Finally
+            logos.ForEach(Sub(l) l.Kill())
+        End Try
+    End Sub
+
+End Class
