@@ -7,7 +7,8 @@ Imports Microsoft.Win32
 ''' Runs a program of the suite in a process of its own, as a person would use it:
 ''' "VbTests.exe PROGRAM.exe [ARGS] -- [STEPS]" calls the program's Main, prints the text of each
 ''' message box as "MSG text" and closes it, and carries out the steps in turn, those given and
-''' then those read from standard input: "Name=text" types into the control of that name (or
+''' then those read from standard input, each once no message is open, the step before has
+''' returned and the form is shown in full: "Name=text" types into the control of that name (or
 ''' moves the slider), "Name" clicks it, "Key\Path\value=text" sets a value under HKCU. It prints
 ''' "DONE" when Main returns; when nothing has happened for RUNNER_IDLE ms (2000) it prints
 ''' "OPEN name: texts" for each form still shown and ends.
@@ -124,16 +125,19 @@ Public Module Runner
         info.UseShellExecute = False
         info.RedirectStandardInput = True
         info.RedirectStandardOutput = True
+        info.RedirectStandardError = True
         info.WorkingDirectory = folder
-        Return Process.Start(info)
+        Dim p As Process = Process.Start(info)
+        p.BeginErrorReadLine()
+        Return p
     End Function
 
     ''' <summary>Waits for a program started by Start to end and returns what it printed.</summary>
     Public Function Finish(ByVal p As Process) As String
         p.StandardInput.Close()
-        Dim output As String = p.StandardOutput.ReadToEnd()
-        p.WaitForExit()
-        Return output
+        Dim output As Tasks.Task(Of String) = p.StandardOutput.ReadToEndAsync()
+        If Not p.WaitForExit(120000) Then p.Kill()
+        Return output.Result
     End Function
 
     ''' <summary>Starts a program through this runner and returns what it printed when it ended.</summary>
