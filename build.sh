@@ -11,5 +11,6 @@ for lib in kernel32:006_a shell32:007_TrayFolder user32:007_TrayFolder; do
   for dir in ${lib#*:}/src tests/VbTests; do cp stubs/native/lib$name.so $dir/$out/; done
 done
 [ "$1" = "--no-test" ] && exit 0
-runner=$(find ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net452 -name xunit.console.exe)
+packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: *//')
+runner=$packages/xunit.runner.console/2.9.3/tools/net452/xunit.console.exe
 HOME=$(mktemp -d) mono "$runner" tests/VbTests/$out/VbTests.exe tests/CsTests/$out/CsTests.dll -parallel none -noshadow
