@@ -36,6 +36,7 @@ Public Class DateFormTests
         SetValue(key, value, "1")
         Dim logos As New List(Of Process)
         Dim windows As New List(Of String)
+        Dim p As Process = Nothing
         Try
             For Each name As String In {"first", "second"}
                 logos.Add(Process.Start("xlogo", "-name " & name & " -geometry 600x400"))
@@ -43,7 +44,7 @@ Public Class DateFormTests
             Next
             Sh("xdotool", "windowfocus --sync " & windows(0))
             Environment.SetEnvironmentVariable("RUNNER_IDLE", "600000")
-            Dim p As Process = Start(NewFolder(), "TrayFolder.exe", form)
+            p = Start(NewFolder(), "TrayFolder.exe", form)
             Environment.SetEnvironmentVariable("RUNNER_IDLE", Nothing)
             WaitTitle(windows(0), stamped("first"))
 
@@ -61,6 +62,7 @@ Public Class DateFormTests
             Assert.Equal("DONE" & vbLf, Finish(p))
         Finally
             logos.ForEach(Sub(l) l.Kill())
+            If p IsNot Nothing AndAlso Not p.HasExited Then p.Kill()
         End Try
     End Sub
 
