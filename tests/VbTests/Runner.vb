@@ -86,9 +86,8 @@ Public Module Runner
     Private Function TryStep(ByVal forms As Form(), ByVal [step] As String) As Boolean
         Dim name As String = [step].Split("="c)(0)
         If name.Contains("\") Then
-            Using key As RegistryKey = Registry.CurrentUser.CreateSubKey(Path.GetDirectoryName(name.Replace("\", "/")).Replace("/", "\"))
-                key.SetValue(Path.GetFileName(name.Replace("\", "/")), [step].Substring(name.Length + 1))
-            End Using
+            Dim cut As Integer = name.LastIndexOf("\"c)
+            SetValue(name.Substring(0, cut), name.Substring(cut + 1), [step].Substring(name.Length + 1))
             Return True
         End If
         For Each f As Form In forms
