@@ -84,9 +84,9 @@ Public Class TaskBarNotifier
         e.Graphics.DrawImage(BackgroundBitmap, 0, 0, BackgroundBitmap.Width, BackgroundBitmap.Height)
         e.Graphics.DrawImage(CloseBitmap, CloseLocation.X, CloseLocation.Y, CloseBitmap.Width, CloseBitmap.Height)
         Using titleFont As New Font(Me.Font, FontStyle.Bold)
-            e.Graphics.DrawString(TitleText, titleFont, Brushes.Black, RectangleF.op_Implicit(TitleRectangle))
+            e.Graphics.DrawString(TitleText, titleFont, Brushes.Black, TitleRectangle)
         End Using
-        e.Graphics.DrawString(ContentText, Me.Font, Brushes.Black, RectangleF.op_Implicit(TextRectangle))
+        e.Graphics.DrawString(ContentText, Me.Font, Brushes.Black, TextRectangle)
     End Sub
 
     Protected Overrides Sub OnMouseUp(ByVal e As MouseEventArgs)
