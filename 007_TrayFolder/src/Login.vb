@@ -299,6 +299,7 @@ SkipMove:
         Label1.Visible = True
         Label2.Visible = True
         Password.Text = ""
+        Me.Show()
         MsgBox("Invalid Password, try again!", , "Login")
         SendKeys.Send("{Home}+{End}")
     End Sub

@@ -65,9 +65,11 @@ Public Class TrayFolderTests
     End Sub
 
     <Fact>
-    Public Sub LoginRefusesAWrongPasswordAndCancelCloses()
-        Assert.Contains("MSG Invalid Password, try again!" & vbLf, Run(Saved(), "TrayFolder.exe", "Login", "--", "Password=wrong", "CmdOK"))
-        Assert.Equal("DONE" & vbLf, Run(Saved(), "TrayFolder.exe", "Login", "--", "CmdCancel"))
+    Public Sub LoginRefusesAWrongPasswordThenOpensWithTheRightOneOrCancelCloses()
+        Dim output As String = Run(Saved(), "TrayFolder.exe", "Login", "--", "Password=wrong", "CmdOK", "Password=pw", "CmdOK")
+        Assert.Contains("MSG Invalid Password, try again!" & vbLf, output)
+        Assert.Contains("ShellExecute Open " & AppData & "Cycling Folder" & vbLf, output)
+        Assert.Equal("MSG Invalid Password, try again!" & vbLf & "DONE" & vbLf, Run(Saved(), "TrayFolder.exe", "Login", "--", "Password=wrong", "CmdOK", "CmdCancel"))
     End Sub
 
     <Fact>
