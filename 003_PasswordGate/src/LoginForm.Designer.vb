@@ -129,6 +129,7 @@ Partial Class LoginForm
         Me.VerifyPasswordBox.Location = New System.Drawing.Point(20, 21)
         Me.VerifyPasswordBox.MaxLength = 0
         Me.VerifyPasswordBox.Name = "VerifyPassword"
+        Me.VerifyPasswordBox.PasswordChar = Global.Microsoft.VisualBasic.ChrW(42)
         Me.VerifyPasswordBox.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.VerifyPasswordBox.Size = New System.Drawing.Size(146, 23)
         Me.VerifyPasswordBox.TabIndex = 3

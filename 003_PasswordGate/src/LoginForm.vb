@@ -150,7 +150,10 @@ Nosettings:
         If Me.PasswordBox.Text = "" Then End
         If Not Me.PasswordBox.Text = Me.VerifyPasswordBox.Text Then End
         If Me.PasswordBox.Text = Me.VerifyPasswordBox.Text Then
-            Shell("""" & "C:\Documents and Settings\" & Environment.UserName & "\Program Files\Tray Folder\Tray Folder.exe" & """", AppWinStyle.NormalFocus)
+            ' The program's folder in the per-user layout, else the folder this gate runs from.
+            Dim program As String = "C:\Documents and Settings\" & Environment.UserName & "\Program Files\Tray Folder\Tray Folder.exe"
+            If Not IO.File.Exists(program) Then program = AppPath & "\Tray Folder.exe"
+            Shell("""" & program & """", AppWinStyle.NormalFocus)
             Application.Exit()
         End If
     End Sub
