@@ -36,16 +36,20 @@ Public Class IconControl
 
     Private Sub Enable_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Enable.Click
         Dim rkLMRun As Microsoft.Win32.RegistryKey
-        rkLMRun = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Titlebar\Tray Folder", True)
+        rkLMRun = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Titlebar\Tray Folder")
         Dim mhkLMRunOnce As Microsoft.Win32.RegistryKey = rkLMRun.CreateSubKey("Settings")
         ' Enable stores "0" and Disable stores "1", as strings.
         mhkLMRunOnce.SetValue("icnc", "0")
+        mhkLMRunOnce.Close()
+        rkLMRun.Close()
     End Sub
 
     Private Sub Disable_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Disable.Click
         Dim rkLMRun As Microsoft.Win32.RegistryKey
-        rkLMRun = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Titlebar\Tray Folder", True)
+        rkLMRun = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Titlebar\Tray Folder")
         Dim mhkLMRunOnce As Microsoft.Win32.RegistryKey = rkLMRun.CreateSubKey("Settings")
         mhkLMRunOnce.SetValue("icnc", "1")
+        mhkLMRunOnce.Close()
+        rkLMRun.Close()
     End Sub
 End Class

@@ -42,6 +42,8 @@ Partial Public Class IconControlForm
         ' Enable stores the string "0". CreateSubKey opens or creates both keys, so the first use
         ' works.
         subkeyin.SetValue("icnc", "0")
+        subkeyin.Close()
+        formkeyin.Close()
     End Sub
 
     Private Sub Disable_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DisableButton.Click
@@ -51,5 +53,7 @@ Partial Public Class IconControlForm
         subkeyin = formkeyin.CreateSubKey("Settings")
         ' Disable stores "1".
         subkeyin.SetValue("icnc", "1")
+        subkeyin.Close()
+        formkeyin.Close()
     End Sub
 End Class
