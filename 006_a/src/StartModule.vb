@@ -11,8 +11,8 @@ Module StartModule
 
         'load registry values.
         Dim x As RegistryKey
-        ' Opened writable so the default below can be stored.
-        x = Registry.CurrentUser.OpenSubKey("Software\Garlarix\Tray Folder\Settings", True)
+        ' Opened writable, and created where missing, so the default below can be stored.
+        x = Registry.CurrentUser.CreateSubKey("Software\Garlarix\Tray Folder\Settings")
 
         Dim t As Object
         t = x.GetValue("receive")
@@ -20,10 +20,11 @@ Module StartModule
         If t = Nothing Then
             x.SetValue("receive", "1")
         End If
+        x.Close()
 
         Application.EnableVisualStyles()
         Application.DoEvents()
-        Dim z As New MainForm(True, a.StartModule.ConvertToLongFileName(args(0)))
+        Dim z As New MainForm(True, a.StartModule.ConvertToLongFileName(If(args.Length > 0, args(0), "")))
         Application.Run(z)
         z = Nothing
 

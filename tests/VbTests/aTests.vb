@@ -8,13 +8,16 @@ Public Class aTests
 
     <Fact>
     Public Sub AnExistingPathOpensTheWindowAndReceiveDefaultsToOne()
-        SetValue(Settings, Nothing, Nothing)
-        SetValue(Settings, "other", "1")
-        Dim folder As String = NewFolder()
-        Dim item As String = Path.Combine(folder, "item.txt")
-        File.WriteAllText(item, "")
-        Assert.Equal("OPEN MainForm: Tray Folder | " & item & vbLf, Run(folder, "a.exe", item))
-        Assert.Equal("1", GetValue(Settings, "receive"))
+        ' With the settings key there, and on a first start without it.
+        For Each seeded As Boolean In {True, False}
+            SetValue(Settings, Nothing, Nothing)
+            If seeded Then SetValue(Settings, "other", "1")
+            Dim folder As String = NewFolder()
+            Dim item As String = Path.Combine(folder, "item.txt")
+            File.WriteAllText(item, "")
+            Assert.Equal("OPEN MainForm: Tray Folder | " & item & vbLf, Run(folder, "a.exe", item))
+            Assert.Equal("1", GetValue(Settings, "receive"))
+        Next
     End Sub
 
     <Fact>
@@ -25,9 +28,10 @@ Public Class aTests
     End Sub
 
     <Fact>
-    Public Sub APathThatDoesNotExistGivesAnEmptyName()
+    Public Sub APathThatDoesNotExistOrNoneGivesAnEmptyName()
         SetValue(Settings, "receive", "1")
         Assert.Equal("OPEN MainForm: Tray Folder | " & vbLf, Run(NewFolder(), "a.exe", "/no/such/item"))
+        Assert.Equal("OPEN MainForm: Tray Folder | " & vbLf, Run(NewFolder(), "a.exe"))
     End Sub
 
 End Class
