@@ -173,7 +173,7 @@ Public Class D0
             ' skipped, if that path does not exist.
             Rename("C:\Users\" + Environment.UserName + "\Secure Deletions", "C:\Users\" + Environment.UserName + "\" + Environment.UserName + "'s Tray Folder\Tools\Shredder\Secure Deletions.{645FF040-5081-101B-9F08-00AA002F954E}")
             System.Threading.Thread.Sleep(100)
-            SComp.DeleteFolder("C:\Users\" + Environment.UserName + "\Secure Deletions.{645FF040-5081-101B-9F08-00AA002F954E}", True)
+            SComp.DeleteFolder("C:\Users\" + Environment.UserName + "\" + Environment.UserName + "'s Tray Folder\Tools\Shredder\Secure Deletions.{645FF040-5081-101B-9F08-00AA002F954E}", True)
         End If
 
 
@@ -304,7 +304,7 @@ Public Class D0
 
         ROKey = ROKey.OpenSubKey("Software\Garlarix", True)
         For Each StrRegNames In ROKey.GetSubKeyNames
-            If ROKey.OpenSubKey(StrRegNames) Is "Tray Folder" Then
+            If StrRegNames = "Tray Folder" Then
                 Dkey = ROKey.OpenSubKey(StrRegNames)
                 ROKey.DeleteSubKey(StrRegNames)
             End If

@@ -42,6 +42,22 @@ Public Class A0Tests
         Assert.True(File.Exists(Path.Combine(users & User & "'s Tray Folder\Cycling Folder", "file.txt")))
     End Sub
 
+    ' A Secure Deletions folder that the shredder cannot finish (a link to nothing stands for a
+    ' file it cannot open) is moved into the tray folder's Tools\Shredder and deleted there.
+    <Fact>
+    Public Sub AFolderTheShredderCannotFinishIsDeletedWhereItWasMoved()
+        Dim folder As String = NewFolder()
+        Dim users As String = Path.Combine(folder, "C:\Users\" & User & "\")
+        Directory.CreateDirectory(users & "Secure Deletions")
+        File.WriteAllText(Path.Combine(users & "Secure Deletions", "file.txt"), "data")
+        Process.Start("ln", "-s /nonexistent """ & Path.Combine(users & "Secure Deletions", "link") & """").WaitForExit()
+
+        Assert.Contains("DONE", Run(folder, "A0.exe", "--", "C2"))
+
+        Assert.False(Directory.Exists(users & "Secure Deletions"))
+        Assert.False(Directory.Exists(users & User & "'s Tray Folder\Tools\Shredder\Secure Deletions.{645FF040-5081-101B-9F08-00AA002F954E}"))
+    End Sub
+
     <Fact>
     Public Sub TheShredderOverwritesEachFileBeforeItGoesWithTheSubfolders()
         Dim folder As String = Path.Combine(NewFolder(), "shred")
