@@ -50,7 +50,7 @@ Public Class Notifier
     End Sub
 
     Private Sub ButtonShowPopup1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonShowPopup1.Click
-        If Not (IsNumeric(Me.textBoxDelayShowing.Text)) OrElse Not (IsNumeric(Me.textBoxDelayStaying.Text)) OrElse Not (IsNumeric(Me.textBoxDelayHiding.Text)) Then
+        If Not (Integer.TryParse(Me.textBoxDelayShowing.Text, Nothing)) OrElse Not (Integer.TryParse(Me.textBoxDelayStaying.Text, Nothing)) OrElse Not (Integer.TryParse(Me.textBoxDelayHiding.Text, Nothing)) Then
             MsgBox("Enter valid Delays (integers)")
         Else
             With taskbarNotifier1
@@ -61,7 +61,7 @@ Public Class Notifier
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         ' Bad delays give a message on every tick instead of a popup.
-        If Not (IsNumeric(Me.textBoxDelayShowing.Text)) OrElse Not (IsNumeric(Me.textBoxDelayStaying.Text)) OrElse Not (IsNumeric(Me.textBoxDelayHiding.Text)) Then
+        If Not (Integer.TryParse(Me.textBoxDelayShowing.Text, Nothing)) OrElse Not (Integer.TryParse(Me.textBoxDelayStaying.Text, Nothing)) OrElse Not (Integer.TryParse(Me.textBoxDelayHiding.Text, Nothing)) Then
             MsgBox("Enter valid Delays (integers)")
         Else
             With taskbarNotifier1

@@ -22,8 +22,16 @@ Public Class NotifierTests
     End Sub
 
     <Fact>
-    Public Sub DelaysThatAreNotNumbersAreRefused()
-        Assert.Equal("MSG Enter valid Delays (integers)" & vbLf & Form, Run(NewFolder(), "TrayFolder.exe", "Notifier", "--", "textBoxDelayHiding=soon", "ButtonShowPopup1"))
+    Public Sub DelaysThatAreNotIntegersAreRefused()
+        For Each delay As String In {"soon", "1.5"}
+            Assert.Equal("MSG Enter valid Delays (integers)" & vbLf & Form, Run(NewFolder(), "TrayFolder.exe", "Notifier", "--", "textBoxDelayHiding=" & delay, "ButtonShowPopup1"))
+        Next
+        ' On the timer too, once the window is hidden: its first tick gives the message.
+        Dim p As Process = RunIdle(32000, "textBoxContent=note", "textBoxDelayHiding=1.5", "TrackBar1=30000", "HideButton")
+        Dim first As Threading.Tasks.Task(Of String) = p.StandardOutput.ReadLineAsync()
+        first.Wait(40000)
+        If Not p.HasExited Then p.Kill()
+        Assert.Equal("MSG Enter valid Delays (integers)", first.Result)
     End Sub
 
     <Fact>
