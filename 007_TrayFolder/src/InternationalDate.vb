@@ -98,8 +98,9 @@ Public Class InternationalDate
         'this code closes this form if the settings requires it
         RegKey = Registry.CurrentUser.OpenSubKey("Software\Titlebar\Tray Folder\Settings")
         Dim response
-        response = RegKey.GetValue("id", 0.0)
-        ' A missing "id" value reads as 0, so the original title is restored and the form closes.
+        response = If(RegKey Is Nothing, 0.0, RegKey.GetValue("id", 0.0))
+        If RegKey IsNot Nothing Then RegKey.Close()
+        ' A missing "id" value or key reads as 0, so the original title is restored and the form closes.
         If response = 0 Then
             SetWindowText(h1, tm1)
             Me.Hide()

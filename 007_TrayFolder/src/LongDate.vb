@@ -99,11 +99,11 @@ Partial Public Class LongDate
             End If
         End If
 
-        ' The key must exist, since OpenSubKey returns Nothing otherwise and GetValue then
-        ' throws. A missing "ld" value reads as 0 and stops the program.
+        ' A missing key or "ld" value reads as 0 and stops the program.
         RegKey = Registry.CurrentUser.OpenSubKey("Software\Titlebar\Tray Folder\Settings") 'the registry key
         Dim value As Object
-        value = RegKey.GetValue("ld", 0.0) 'obtaining the value of the key
+        value = If(RegKey Is Nothing, 0.0, RegKey.GetValue("ld", 0.0)) 'obtaining the value of the key
+        If RegKey IsNot Nothing Then RegKey.Close()
         If value = 0 Then
             ' Puts the saved title back before exit; the rest of this tick still runs after
             ' Close.

@@ -118,8 +118,9 @@ Public Class LongDatewMT
 
         ' Read on every tick, so clearing the setting takes effect within about 75 ms.
         RegKey = Registry.CurrentUser.OpenSubKey("Software\Titlebar\Tray Folder\Settings")
-        Dim idState As Object = RegKey.GetValue("ldmt", 0.0)
-        ' A value of 0, or no value at all, restores the title and closes the helper.
+        Dim idState As Object = If(RegKey Is Nothing, 0.0, RegKey.GetValue("ldmt", 0.0))
+        If RegKey IsNot Nothing Then RegKey.Close()
+        ' A value of 0, or no value or key at all, restores the title and closes the helper.
         If idState = 0 Then
             SetWindowText(h1, tm1)  'sets the window back to its original state
             Me.Hide()

@@ -92,8 +92,9 @@ Public Class ShortDatewMT
             End If
         End If
         RegKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Garlarix\Tray Folder\Settings")
-        ' An absent value reads as 0.0 and closes the form.
-        Dim regValue As Object = RegKey.GetValue("sdmt", 0.0)
+        ' An absent value or key reads as 0.0 and closes the form.
+        Dim regValue As Object = If(RegKey Is Nothing, 0.0, RegKey.GetValue("sdmt", 0.0))
+        If RegKey IsNot Nothing Then RegKey.Close()
         If regValue = 0 Then
             SetWindowText(h1, tm1)
             Me.Hide()

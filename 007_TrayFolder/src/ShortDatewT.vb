@@ -95,8 +95,9 @@ Public Class ShortDatewT
             End If
         End If
         RegKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Garlarix\Tray Folder\Settings")
-        ' A missing value defaults to 0.0, so an absent setting also turns the feature off.
-        Dim regValue As Object = RegKey.GetValue("sdt", 0.0)
+        ' A missing value or key defaults to 0.0, so an absent setting also turns the feature off.
+        Dim regValue As Object = If(RegKey Is Nothing, 0.0, RegKey.GetValue("sdt", 0.0))
+        If RegKey IsNot Nothing Then RegKey.Close()
         If regValue = 0 Then
             SetWindowText(h1, tm1)
             Me.Hide()

@@ -33,6 +33,9 @@ Public Class DateFormTests
     <InlineData("ShortDatewMT", "Software\Garlarix\Tray Folder\Settings", "sdmt", "Short Date", "HH:mm")>
     Public Sub TheDateStampsTheForegroundTitleAndComesOffAgain(ByVal form As String, ByVal key As String, ByVal value As String, ByVal dateFormat As String, ByVal timeFormat As String)
         Dim stamped As Func(Of String, Func(Of String)) = Function(title) Function() title & New String(" "c, 20) & Format(Now, dateFormat) & If(timeFormat = "", "", "        " & Format(Now, timeFormat))
+        ' Without the settings key the form ends, as it does without the value.
+        SetValue(key, Nothing, Nothing)
+        Assert.Equal("DONE" & vbLf, Run(NewFolder(), "TrayFolder.exe", form))
         SetValue(key, value, "1")
         Dim logos As New List(Of Process)
         Dim windows As New List(Of String)
