@@ -45,9 +45,9 @@ Public Class InternationalDate
     Declare Function SetWindowText Lib "user32" Alias "SetWindowTextA" (ByVal hwnd As Integer, ByVal lpString As String) As Integer
     Declare Function GetForegroundWindow Lib "user32" Alias "GetForegroundWindow" () As Integer
     Private Declare Function FindWindowEx Lib "user32" Alias "FindWindowExA" _
-    (ByVal hWnd1 As Long, ByVal hWnd2 As Long, _
+    (ByVal hWnd1 As Integer, ByVal hWnd2 As Integer, _
      <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpsz1 As String, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpsz2 As String) _
-     As Long
+     As Integer
     Declare Function IsIconic Lib "user32" (ByVal hwnd As Int32) As Int32
     Declare Function GetClientRect Lib "user32" (ByVal hwnd As Integer, ByRef lpRect As RECT) As Integer
     Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Long)

@@ -13,10 +13,10 @@ Public Class LongDatewMT
     Declare Function GetForegroundWindow Lib "user32" () As Integer 'retrieves handle of the active window
     Private Declare Function FindWindowEx Lib "user32" _
                                           Alias "FindWindowExA" _
-                                           (ByVal hWnd1 As Long, _
-                                           ByVal hWnd2 As Long, _
+                                           (ByVal hWnd1 As Integer, _
+                                           ByVal hWnd2 As Integer, _
                                           <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpsz1 As String, _
-                                          <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpsz2 As String) As Long
+                                          <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpsz2 As String) As Integer
     Declare Function IsIconic Lib "user32" (ByVal hwnd As Integer) As Integer 'if minimized returns a > 0
     Declare Function GetClientRect Lib "user32" (ByVal hwnd As Integer, ByRef lpRect As RECT) As Integer ' Returns the width & height of the client area of the window
     Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Long)

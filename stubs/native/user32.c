@@ -43,15 +43,15 @@ int GetForegroundWindow(void)
     return (int)TopLevel(d, focus);
 }
 
-long FindWindowExA(long parent, long after, const char *className, const char *windowName)
+int FindWindowExA(int parent, int after, const char *className, const char *windowName)
 {
     Display *d = Open();
     Window root, back, *children;
     unsigned int count;
-    long top = 0;
+    int top = 0;
     if (d == NULL) return 0;
     if (XQueryTree(d, DefaultRootWindow(d), &root, &back, &children, &count) && children) {
-        if (count > 0) top = (long)children[count - 1];
+        if (count > 0) top = (int)children[count - 1];
         XFree(children);
     }
     return top;
