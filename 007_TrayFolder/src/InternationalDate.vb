@@ -116,7 +116,9 @@ Public Class InternationalDate
         If h1 <> h2 Then
             lent1 = GetWindowText(h1, tex1, 256)
             tm1 = Strings.Left(tex1, lent1)
-            tt3 = Format(Now(), Format(Now, "yyyy-MM-dd"))
+            ' Only a window 550 or more wide has its stamp refreshed; a narrower one keeps the one
+            ' Display wrote.
+            If windowwidth >= 550 Then tt3 = Format(Now(), Format(Now, "yyyy-MM-dd"))
             If tm1 = tm3 & "                    " & tt3 Then
                 SetWindowText(h1, tm3)
             End If

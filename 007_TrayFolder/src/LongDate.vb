@@ -118,7 +118,9 @@ Partial Public Class LongDate
 
             lent1 = CShort(GetWindowText(h1, tex1, 256)) 'stores the length of tex1
             tm1 = Microsoft.VisualBasic.Left(tex1, lent1) 'stores the retrieved text of lenght = lent1 to tm1
-            tt3 = Format(Now, "Long Date")
+            ' Only a window 550 or more wide has its stamp refreshed; a narrower one keeps the one
+            ' Display wrote.
+            If windowwidth >= 550 Then tt3 = Format(Now, "Long Date")
             If tm1 = tm3 & "                    " & tt3 Then 'removes the time if h2 was the active widow before focus shifted from it
                 SetWindowText(h1, tm3)
             End If

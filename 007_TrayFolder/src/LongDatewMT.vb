@@ -135,7 +135,9 @@ Public Class LongDatewMT
 
             lent1 = GetWindowText(h1, tex1, 256)    'gets the length of the original text
             tm1 = Microsoft.VisualBasic.Left(tex1, lent1)                 'crops the extra space off the original text
-            tt3 = Format(Now, "Long Date") & "        " & Format(Now, "HH:mm")    'for someone to minimize the app with the original text with the concated text on it
+            ' Only a window 550 or more wide has its stamp refreshed; a narrower one keeps the one
+            ' Display wrote.
+            If windowwidth >= 550 Then tt3 = Format(Now, "Long Date") & "        " & Format(Now, "HH:mm")    'for someone to minimize the app with the original text with the concated text on it
             If tm1 = tm3 & "                    " & tt3 Then 'compares current title bar text with the original text to see if it has changed
                 SetWindowText(h1, tm3)  'sets the window back to its original state
             End If
