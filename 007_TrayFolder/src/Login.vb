@@ -131,7 +131,10 @@ Friend Class Login
 		VerifyPassword.Text = CStr(base64Decode(VerifyPassword.Text))
 
 		VerifyPassword.Visible = False
-		If Password.Text = "" Then End
+		If Password.Text = "" Then
+			Me.Close()
+			Exit Sub
+		End If
 
 		FSO = New IWshRuntimeLibrary.FileSystemObject
 		If Password.Text = VerifyPassword.Text Then
@@ -311,7 +314,10 @@ SkipMove:
 		If Password.Text <> VerifyPassword.Text Then
 			MsgBox("Invalid Password !!")
 		End If
-        If Password.Text <> VerifyPassword.Text Then End
+        If Password.Text <> VerifyPassword.Text Then
+            Me.Close()
+            Exit Sub
+        End If
         VerifyPassword.Text = ""
         VerifyPassword.Text = ""
         CmdOK2.Visible = False

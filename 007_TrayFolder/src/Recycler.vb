@@ -176,10 +176,12 @@ Friend Class Recycler
 		VerifyPassword.Text = CStr(Me.base64Decode(VerifyPassword.Text))
 		VerifyPassword.Visible = False
 		If Password.Text = "" Then
-			End
+			Me.Close()
+			Exit Sub
 		End If
 		If Not Password.Text = VerifyPassword.Text Then
-			End
+			Me.Close()
+			Exit Sub
 		End If
 		If Password.Text = VerifyPassword.Text Then
 			Me.Visible = False

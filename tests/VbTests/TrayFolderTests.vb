@@ -61,7 +61,7 @@ Public Class TrayFolderTests
         Dim output As String = Run(Saved(), "TrayFolder.exe", "Login", "--", "Password=change", "CmdOK", "Password=pw", "CmdOK2", "VerifyPassword=new", "SavePassword")
         Assert.Equal("MSG Your new password is...  new       You can use it to login now." & vbLf & "DONE" & vbLf, output)
         Assert.Equal("bmV3", GetValue(Settings, "tf04"))
-        Assert.Equal("MSG Invalid Password !!" & vbLf, Run(Saved(), "TrayFolder.exe", "Login", "--", "Password=change", "CmdOK", "Password=old", "CmdOK2"))
+        Assert.Equal("MSG Invalid Password !!" & vbLf & "DONE" & vbLf, Run(Saved(), "TrayFolder.exe", "Login", "--", "Password=change", "CmdOK", "Password=old", "CmdOK2"))
     End Sub
 
     <Fact>
@@ -70,6 +70,8 @@ Public Class TrayFolderTests
         Assert.Contains("MSG Invalid Password, try again!" & vbLf, output)
         Assert.Contains("ShellExecute Open " & AppData & "Cycling Folder" & vbLf, output)
         Assert.Equal("MSG Invalid Password, try again!" & vbLf & "DONE" & vbLf, Run(Saved(), "TrayFolder.exe", "Login", "--", "Password=wrong", "CmdOK", "CmdCancel"))
+        ' An empty one closes the form.
+        Assert.Equal("DONE" & vbLf, Run(Saved(), "TrayFolder.exe", "Login", "--", "Password=", "CmdOK"))
     End Sub
 
     <Fact>
@@ -80,6 +82,15 @@ Public Class TrayFolderTests
         Assert.Equal("MSG Unprotected." & vbLf & "DONE" & vbLf, Run(folder, "TrayFolder.exe", "Recycler", "--", "Password=pw", "CmdOK"))
         Assert.True(Directory.Exists(Path.Combine(folder, TrayFolder & "Recycle")))
         Assert.False(Directory.Exists(Path.Combine(folder, TrayFolder & "Recycle" & Ext)))
+    End Sub
+
+    <Fact>
+    Public Sub RecyclerClosesOnAWrongOrEmptyPassword()
+        For Each password As String In {"wrong", ""}
+            Dim folder As String = Saved()
+            Assert.Equal("DONE" & vbLf, Run(folder, "TrayFolder.exe", "Recycler", "--", "Password=" & password, "CmdOK"))
+            Assert.False(Directory.Exists(Path.Combine(folder, TrayFolder & "Recycle")))
+        Next
     End Sub
 
     <Fact>
