@@ -225,6 +225,8 @@ SkipMove:
                 ms8 = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Garlarix\Tray Folder", True)
                 mSubKey88 = ms8.CreateSubKey("Settings")
                 mSubKey88.SetValue("install2", "1")
+                ' The first-run steps above may fail and be skipped; a failure below is not ignored.
+                On Error GoTo 0
             End If
             If FSO.FolderExists("C:\Documents and Settings\" & System.Environment.UserName & "\Application Data" & "\Cycling Folder") = False And FSO.FileExists("C:\Documents and Settings\" & System.Environment.UserName & "\Application Data" & "\Cycling") = False Then
                 MsgBox("Your Cycling Folder does not exists! Nor does the 'Cycling' file which is comprised of your Cycling Folder's files in their protected form! You may need to go to your Application Data file and recreate the 'Cycling Folder' and use the backup files that have been created in Tray Folder's Program Files folder.", vbCritical + MsgBoxStyle.OkOnly)

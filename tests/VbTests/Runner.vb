@@ -10,8 +10,8 @@ Imports Microsoft.Win32
 ''' then those read from standard input, each once no message is open, the step before has
 ''' returned and the form is shown in full: "Name=text" types into the control of that name (or
 ''' moves the slider), "Name" clicks it, "Key\Path\value=text" sets a value under HKCU. It prints
-''' "DONE" when Main returns; when nothing has happened for RUNNER_IDLE ms (2000) it prints
-''' "OPEN name: texts" for each form still shown and ends.
+''' "DONE" when Main returns ("ERROR type" when a step fails); when nothing has happened for
+''' RUNNER_IDLE ms (2000) it prints "OPEN name: texts" for each form still shown and ends.
 ''' </summary>
 Public Module Runner
 
@@ -107,14 +107,21 @@ Public Module Runner
     ' Run apart from the check, so that a modal message that the action opens does not hold up
     ' the watcher; the next step waits until this one has returned.
     Private Sub Act(ByVal control As Control, ByVal value As String)
-        If TypeOf control Is TrackBar Then
-            CType(control, TrackBar).Value = CInt(value.Substring(1))
-            GetType(TrackBar).GetMethod("OnScroll", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control, New Object() {EventArgs.Empty})
-        ElseIf value.StartsWith("=") Then
-            control.Text = value.Substring(1)
-        Else
-            CType(control, Button).PerformClick()
-        End If
+        Try
+            If TypeOf control Is TrackBar Then
+                CType(control, TrackBar).Value = CInt(value.Substring(1))
+                GetType(TrackBar).GetMethod("OnScroll", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control, New Object() {EventArgs.Empty})
+            ElseIf value.StartsWith("=") Then
+                control.Text = value.Substring(1)
+            Else
+                CType(control, Button).PerformClick()
+            End If
+        Catch ex As Exception
+            ' An error that the program leaves unhandled ends it, as a click does when it runs on
+            ' its own.
+            Console.WriteLine("ERROR " & ex.GetType().Name)
+            Environment.Exit(1)
+        End Try
         Busy = False
     End Sub
 

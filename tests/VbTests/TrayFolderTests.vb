@@ -57,6 +57,14 @@ Public Class TrayFolderTests
     End Sub
 
     <Fact>
+    Public Sub LoginKeepsTheArchiveThatItCannotExtract()
+        Dim folder As String = Saved()
+        File.WriteAllText(Path.Combine(folder, AppData & "Cycling"), "not a zip")
+        Run(folder, "TrayFolder.exe", "Login", "--", "Password=pw", "CmdOK")
+        Assert.True(File.Exists(Path.Combine(folder, AppData & "Cycling Folder.zip")))
+    End Sub
+
+    <Fact>
     Public Sub LoginChangesThePasswordAfterCheckingTheOldOne()
         Dim output As String = Run(Saved(), "TrayFolder.exe", "Login", "--", "Password=change", "CmdOK", "Password=pw", "CmdOK2", "VerifyPassword=new", "SavePassword")
         Assert.Equal("MSG Your new password is...  new       You can use it to login now." & vbLf & "DONE" & vbLf, output)
