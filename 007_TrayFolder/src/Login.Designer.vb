@@ -135,6 +135,7 @@ Partial Class Login
         Me.VerifyPassword.Location = New System.Drawing.Point(20, 21)
         Me.VerifyPassword.MaxLength = 0
         Me.VerifyPassword.Name = "VerifyPassword"
+        Me.VerifyPassword.PasswordChar = Global.Microsoft.VisualBasic.ChrW(42)
         Me.VerifyPassword.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.VerifyPassword.Size = New System.Drawing.Size(146, 23)
         Me.VerifyPassword.TabIndex = 3
