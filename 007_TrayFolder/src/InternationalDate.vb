@@ -100,7 +100,8 @@ Public Class InternationalDate
         Dim response
         response = If(RegKey Is Nothing, 0.0, RegKey.GetValue("id", 0.0))
         If RegKey IsNot Nothing Then RegKey.Close()
-        ' A missing "id" value or key reads as 0, so the original title is restored and the form closes.
+        ' A missing "id" value or key reads as 0, so the original title is restored and the form
+        ' closes.
         If response = 0 Then
             SetWindowText(h1, tm1)
             Me.Hide()
