@@ -25,7 +25,7 @@ Public Class A0Tests
             File.WriteAllText(Path.Combine(users & name, "file.txt"), "data")
         Next
 
-        Dim output As String = Run(folder, "A0.exe", "--", "C2")
+        Dim output As String = Run(folder, "A0.exe", "--", "OKButton")
 
         Assert.Contains("MSG In order to avoid the risk", output)
         Assert.Contains("DONE", output)
@@ -52,7 +52,7 @@ Public Class A0Tests
         File.WriteAllText(Path.Combine(users & "Secure Deletions", "file.txt"), "data")
         Process.Start("ln", "-s /nonexistent """ & Path.Combine(users & "Secure Deletions", "link") & """").WaitForExit()
 
-        Assert.Contains("DONE", Run(folder, "A0.exe", "--", "C2"))
+        Assert.Contains("DONE", Run(folder, "A0.exe", "--", "OKButton"))
 
         Assert.False(Directory.Exists(users & "Secure Deletions"))
         Assert.False(Directory.Exists(users & User & "'s Tray Folder\Tools\Shredder\Secure Deletions.{645FF040-5081-101B-9F08-00AA002F954E}"))
@@ -67,7 +67,7 @@ Public Class A0Tests
         Dim link As String = folder & ".link"
         Process.Start("ln", """" & secret & """ """ & link & """").WaitForExit()
 
-        Call New A0.A0().B0(folder, 1)
+        Call New A0.Shredder().ShredFolder(folder, 1)
 
         Assert.False(Directory.Exists(folder))
         Assert.Equal(New Byte(5) {}, File.ReadAllBytes(link))
@@ -79,7 +79,7 @@ Public Class A0Tests
         Directory.CreateDirectory(Path.Combine(folder, "sub"))
         File.WriteAllText(Path.Combine(folder, "a.txt"), "12345")
         File.WriteAllText(Path.Combine(folder, "sub", "b.txt"), "123")
-        Using form As New A0.D0
+        Using form As New A0.MainForm
             Assert.Equal(8L, form.FolderSize(folder, True))
             Assert.Equal(0L, form.FolderSize(Path.Combine(folder, "missing"), True))
         End Using

@@ -3,11 +3,11 @@ Imports System.IO.Path
 Imports Scripting
 Imports Microsoft.Win32
 
-Public Class D0
+Public Class MainForm
 
     Const SW_SHOWNORMAL As Short = 1
-    Dim Shredder As New A0
-    Dim ProgressForm As New B0
+    Dim Shredder As New Shredder
+    Dim ProgressForm As New ProgressForm
     Dim AppPath As String = Application.StartupPath
 
 
@@ -21,7 +21,7 @@ Public Class D0
     <STAThread()> Shared Sub Main()
         ' The form has zero size and zero opacity, and it has no taskbar button. It only keeps the
         ' message loop alive for the message and progress windows.
-        Application.Run(New D0)
+        Application.Run(New MainForm)
     End Sub
 
     Public Sub New()
@@ -29,11 +29,11 @@ Public Class D0
     End Sub
 
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub MainForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Any error while showing the message is ignored, so loading the form never fails.
         On Error Resume Next
-        Dim OVMessage As New C0
-        OVMessage.B2.Text = "The Tray Folder program will now verify that all file system entries made by setup have been removed. The 'Secure Deletions' folder will also be shredded when you click 'OK'. The amount of time this will take depends upon the size of your Secure Deletions folder."
+        Dim OVMessage As New MessageForm
+        OVMessage.MessageLabel.Text = "The Tray Folder program will now verify that all file system entries made by setup have been removed. The 'Secure Deletions' folder will also be shredded when you click 'OK'. The amount of time this will take depends upon the size of your Secure Deletions folder."
         OVMessage.Show()
     End Sub
 
@@ -62,7 +62,7 @@ Public Class D0
         Dim SecpathSize As Integer
         Dim SecpathSizeD As String
         Dim SecpathSizeM As Integer
-        Dim SupFrm As New C0
+        Dim SupFrm As New MessageForm
         SupFrm.Hide()
         SupFrm = Nothing
 
@@ -75,7 +75,7 @@ Public Class D0
         SComp = CreateObject("Scripting.FileSystemObject")
 
         ProgressForm.Show()
-        ProgressForm.A1.Value = 0
+        ProgressForm.ProgressBar1.Value = 0
         System.Threading.Thread.Sleep(20)
 
         'This code removes the application's context menu item from the file system.
@@ -101,26 +101,26 @@ Public Class D0
         If SComp.FolderExists("C:\Recycle.{645FF040-5081-101B-9F08-00AA002F954E}") Then
             SComp.DeleteFolder("C:\Recycle.{645FF040-5081-101B-9F08-00AA002F954E}", True)
         End If
-        ProgressForm.A1.Value = 10
+        ProgressForm.ProgressBar1.Value = 10
         System.Threading.Thread.Sleep(100)
 
 
         'Delete the secure deletion folder if it still exists. This code will allow you to work around having a secure deletion folder on your desktop when the recycle bin entry is still needed.
         'Files in the secure deletions folder will not be restored.
         If SComp.FolderExists("C:\Users\" + Environment.UserName + "\Secure Deletions.{645FF040-5081-101B-9F08-00AA002F954E}") Then
-            Call Shredder.B0("C:\Users\" + Environment.UserName + "\Secure Deletions.{645FF040-5081-101B-9F08-00AA002F954E}", 1)
+            Call Shredder.ShredFolder("C:\Users\" + Environment.UserName + "\Secure Deletions.{645FF040-5081-101B-9F08-00AA002F954E}", 1)
         End If
-        ProgressForm.A1.Value = 40
+        ProgressForm.ProgressBar1.Value = 40
         System.Threading.Thread.Sleep(200)
 
         'Rename the non-existant secure deletion folder.
-        ProgressForm.A1.Value = 50
+        ProgressForm.ProgressBar1.Value = 50
         System.Threading.Thread.Sleep(200)
         If SComp.FolderExists("C:\Users\" + Environment.UserName + "\Secure Deletions") Then
-            Call Shredder.B0("C:\Users\" + Environment.UserName + "\Secure Deletions", 1)
+            Call Shredder.ShredFolder("C:\Users\" + Environment.UserName + "\Secure Deletions", 1)
         End If
         If SComp.FolderExists("C:\Users\" + Environment.UserName + "\Secure Deletions.{645FF040-5081-101B-9F08-00AA002F954E}") Then
-            Call Shredder.B0("C:\Users\" + Environment.UserName + "\Secure Deletions.{645FF040-5081-101B-9F08-00AA002F954E}", 1)
+            Call Shredder.ShredFolder("C:\Users\" + Environment.UserName + "\Secure Deletions.{645FF040-5081-101B-9F08-00AA002F954E}", 1)
         End If
 
         sA = System.IO.Directory.GetLogicalDrives()
@@ -145,7 +145,7 @@ Public Class D0
             Dim Drv2 As Scripting.Drive = SComp.GetDrive(sStrng)
             If Drv2.IsReady Then
                 If SComp.FolderExists(sStrng + "Secure Deletions") Then
-                    Call Shredder.B0(sStrng + "Secure Deletions", 1)
+                    Call Shredder.ShredFolder(sStrng + "Secure Deletions", 1)
                 End If
             End If
         Next sStrng
@@ -158,14 +158,14 @@ Public Class D0
             Dim Drv3 As Scripting.Drive = SComp.GetDrive(sStrng)
             If Drv3.IsReady Then
                 If SComp.FolderExists(sStrng + "Secure Deletions.{645FF040-5081-101B-9F08-00AA002F954E}") Then
-                    Call Shredder.B0(sStrng + "Secure Deletions.{645FF040-5081-101B-9F08-00AA002F954E}", 1)
+                    Call Shredder.ShredFolder(sStrng + "Secure Deletions.{645FF040-5081-101B-9F08-00AA002F954E}", 1)
                 End If
             End If
         Next sStrng
 
         'Delete the tray folder main Program Files folder.
         If SComp.FolderExists("C:\Users\" + Environment.UserName + "\Program Files\Tray Folder") Then
-            Call Shredder.B0("C:\Users\" + Environment.UserName + "\Program Files\Tray Folder", 1)
+            Call Shredder.ShredFolder("C:\Users\" + Environment.UserName + "\Program Files\Tray Folder", 1)
         End If
 
         If SComp.FolderExists("C:\Users\" + Environment.UserName + "\Secure Deletions") Then
@@ -177,8 +177,8 @@ Public Class D0
         End If
 
 
-        ' This second pass removes whatever is left if the call on Shredder.B0 above did not
-        ' remove the whole folder. The same check repeats near the end.
+        ' This second pass removes whatever is left if the call on Shredder.ShredFolder above
+        ' did not remove the whole folder. The same check repeats near the end.
         If SComp.FolderExists("C:\Users\" + Environment.UserName + "\Program Files\Tray Folder") Then
             SComp.DeleteFolder("C:\Users\" + Environment.UserName + "\Program Files\Tray Folder", True)
         End If
@@ -187,7 +187,7 @@ Public Class D0
             SComp.DeleteFolder("C:\Users\" + Environment.UserName + "\Secure Deletions.{645FF040-5081-101B-9F08-00AA002F954E}", True)
         End If
 
-        ProgressForm.A1.Value = 60
+        ProgressForm.ProgressBar1.Value = 60
         System.Threading.Thread.Sleep(10)
         'This code deletes all registry entries made by this program in the current user segment.
         '--------------------------
@@ -196,7 +196,7 @@ Public Class D0
         ' DeleteSubKeyTree removes the key together with all of its subkeys and values.
         REgKey1.DeleteSubKeyTree("Tray Folder")
 
-        ProgressForm.A1.Value = 70
+        ProgressForm.ProgressBar1.Value = 70
         System.Threading.Thread.Sleep(100)
         'Delete settings subkeys.
 
@@ -214,10 +214,10 @@ Public Class D0
         REgKey3.DeleteValue("TrayFolder2")
 
         'Delete the overwrite folder if it exists. This folder should only exist after a software crash.
-        ProgressForm.A1.Value = 80
+        ProgressForm.ProgressBar1.Value = 80
         System.Threading.Thread.Sleep(300)
 
-        ProgressForm.A1.Value = 90
+        ProgressForm.ProgressBar1.Value = 90
         System.Threading.Thread.Sleep(100)
 
         'Delete the overwrite folder.
@@ -254,13 +254,12 @@ Public Class D0
             SComp.DeleteFolder("C:\Users\" + Environment.UserName + "\Program Files\Tray Folder", True)
         End If
 
-        ProgressForm.A1.Value = 100
+        ProgressForm.ProgressBar1.Value = 100
         System.Threading.Thread.Sleep(1000)
         ProgressForm.Hide()
 
-        ' 0 + 64 is an OK button with the information icon. The box is modal, so the folder moves
-        ' below start only after the user closes it.
-        MsgBox("In order to avoid the risk of removing your personal folders and/or files your personal tray folders will not be removed by this uninstall." + vbCrLf + " " + vbCrLf + "The launcher tray folder is typically located under the user's profile on the C:\Drive." + vbCrLf + " " + vbCrLf + "More specifically at... C:\Users\" + Environment.UserName + "\" + Environment.UserName + "'s Tray Folder" + vbCrLf + " " + vbCrLf + "Make sure any personal folders and files located in your launcher tray folder are secured and delete your tray folder." + vbCrLf + " " + vbCrLf + "Your secure/hidden tray folder, named the 'Cycling Folder', located in your 'My Documents' folder will be moved to your launcher tray folder." + vbCrLf + " " + vbCrLf + "The Secure Deletions folder has been shredded and removed.", 0 + 64)
+        ' The box is modal, so the folder moves below start only after the user closes it.
+        MsgBox("In order to avoid the risk of removing your personal folders and/or files your personal tray folders will not be removed by this uninstall." + vbCrLf + " " + vbCrLf + "The launcher tray folder is typically located under the user's profile on the C:\Drive." + vbCrLf + " " + vbCrLf + "More specifically at... C:\Users\" + Environment.UserName + "\" + Environment.UserName + "'s Tray Folder" + vbCrLf + " " + vbCrLf + "Make sure any personal folders and files located in your launcher tray folder are secured and delete your tray folder." + vbCrLf + " " + vbCrLf + "Your secure/hidden tray folder, named the 'Cycling Folder', located in your 'My Documents' folder will be moved to your launcher tray folder." + vbCrLf + " " + vbCrLf + "The Secure Deletions folder has been shredded and removed.", MsgBoxStyle.OkOnly + MsgBoxStyle.Information)
 
         If SComp.FolderExists("C:\Users\" + Environment.UserName + "\AppData\Cycling Folder") Then
             Rename("C:\Users\" + Environment.UserName + "\AppData\Cycling Folder", "C:\Users\" + Environment.UserName + "\" + Environment.UserName + "'s Tray Folder\Cycling Folder")

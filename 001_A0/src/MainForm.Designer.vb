@@ -1,4 +1,4 @@
-Partial Class D0
+Partial Class MainForm
     Inherits System.Windows.Forms.Form
 
     'Form overrides dispose to clean up the component list.
