@@ -13,8 +13,7 @@ namespace b.Obfuscator
 
 		public virtual string Text {
 			get {
-				var val = this.text;
-				return val;
+				return this.text;
 			}
 			set {
 				this.text = value;

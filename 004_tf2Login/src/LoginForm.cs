@@ -429,7 +429,7 @@ namespace tf2_Login
 
 		private const string BASE_64_MAP_INIT = "ABCDEFGHIJKLMNOPQRSTUVWXYZabcdefghijklmnopqrstuvwxyz0123456789+/";
 
-		private object Strings1;
+		private object nl;
 
 		private object[] Base64EncMap;
 
@@ -491,7 +491,7 @@ ref string lpDirectory, int nShowCmd);
 		//--------------------------------------------------------------------------------
 		public void InitializeEncodeMap()
 		{
-			this.Strings1 = "<P>\r\n";
+			this.nl = "<P>\r\n";
 			int mapLength = Strings.Len(BASE_64_MAP_INIT);
 			for (int index = 0; index <= mapLength - 1; index++)
 			{
@@ -612,8 +612,7 @@ ref string lpDirectory, int nShowCmd);
 			InitializeEncodeMap();
 			this.Hide();
 			var softwareKey1 = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\\Titlebar\\Tray Folder\\Settings");
-			var _wtv0 = Conversions.ToString(softwareKey1.GetValue("tf04", 0d));
-			this.VerifyPassword.Text = _wtv0;
+			this.VerifyPassword.Text = Conversions.ToString(softwareKey1.GetValue("tf04", 0d));
 			object encodedText = this.VerifyPassword.Text;
 			this.VerifyPassword.Text = Conversions.ToString(this.base64Decode(ref encodedText));
 			this.VerifyPassword.Visible = false;
