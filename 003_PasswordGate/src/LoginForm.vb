@@ -6,7 +6,7 @@ Friend Class LoginForm
         'This call is required by the Windows Form Designer.
         InitializeComponent()
     End Sub
-    Private Const LoginTimeout As Short = 1
+    Private Const MapStart As Short = 1
     Private Const Base64Chars As String = "ABCDEFGHIJKLMNOPQRSTUVWXYZabcdefghijklmnopqrstuvwxyz0123456789+/"
 
     <STAThread()> Shared Sub Main()
