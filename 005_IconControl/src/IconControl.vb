@@ -35,21 +35,21 @@ Public Class IconControl
     End Sub
 
     Private Sub Enable_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Enable.Click
-        Dim rkLMRun As Microsoft.Win32.RegistryKey
-        rkLMRun = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Titlebar\Tray Folder")
-        Dim mhkLMRunOnce As Microsoft.Win32.RegistryKey = rkLMRun.CreateSubKey("Settings")
+        Dim trayFolderKey As Microsoft.Win32.RegistryKey
+        trayFolderKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Titlebar\Tray Folder")
+        Dim settingsKey As Microsoft.Win32.RegistryKey = trayFolderKey.CreateSubKey("Settings")
         ' Enable stores "0" and Disable stores "1", as strings.
-        mhkLMRunOnce.SetValue("icnc", "0")
-        mhkLMRunOnce.Close()
-        rkLMRun.Close()
+        settingsKey.SetValue("icnc", "0")
+        settingsKey.Close()
+        trayFolderKey.Close()
     End Sub
 
     Private Sub Disable_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Disable.Click
-        Dim rkLMRun As Microsoft.Win32.RegistryKey
-        rkLMRun = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Titlebar\Tray Folder")
-        Dim mhkLMRunOnce As Microsoft.Win32.RegistryKey = rkLMRun.CreateSubKey("Settings")
-        mhkLMRunOnce.SetValue("icnc", "1")
-        mhkLMRunOnce.Close()
-        rkLMRun.Close()
+        Dim trayFolderKey As Microsoft.Win32.RegistryKey
+        trayFolderKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Titlebar\Tray Folder")
+        Dim settingsKey As Microsoft.Win32.RegistryKey = trayFolderKey.CreateSubKey("Settings")
+        settingsKey.SetValue("icnc", "1")
+        settingsKey.Close()
+        trayFolderKey.Close()
     End Sub
 End Class
