@@ -209,7 +209,7 @@ SkipMove:
                 With scs
                     .TargetPath = "C:\Windows\tf2.exe"
                     .Hotkey = "CTRL+ALT+T"
-                    .WindowStyle = 1
+                    .WindowStyle = SW_SHOWNORMAL
                     .Description = "Start Program"
                     .IconLocation = AppPath & "\" & "Tray Folder.exe"
                     .Save()
