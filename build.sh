@@ -5,7 +5,7 @@ set -e
 cd "$(dirname "$0")"
 dotnet build Suite.slnx -v q -nologo
 out=bin/Debug/net48
-for lib in kernel32:006_a shell32:007_TrayFolder user32:007_TrayFolder; do
+for lib in kernel32:a shell32:TrayFolder user32:TrayFolder; do
   name=${lib%%:*}
   gcc -shared -fPIC -O2 -o stubs/native/lib$name.so stubs/native/$name.c -lX11
   for dir in ${lib#*:}/src tests/VbTests; do cp stubs/native/lib$name.so $dir/$out/; done

@@ -1,4 +1,4 @@
-/* Stand-in for the one kernel32 function that 006_a calls: GetLongPathNameA.
+/* Stand-in for the one kernel32 function that the part a calls: GetLongPathNameA.
    Linux has no short (8.3) names, so the long name of an existing path is the path itself. */
 #include <string.h>
 #include <sys/stat.h>

@@ -1,4 +1,4 @@
-/* Plain stand-in for the Windows shell's ShellExecuteA, as 007_TrayFolder calls it to open a
+/* Plain stand-in for the Windows shell's ShellExecuteA, as TrayFolder calls it to open a
    folder: there is no shell to open it in, so it prints the verb and the path on standard output
    and answers as the shell does, above 32 where the path exists and 2 (file not found) where not. */
 #include <stdio.h>

@@ -1,4 +1,4 @@
-/* Stand-in for the user32 functions that the title-bar date forms of 007_TrayFolder call,
+/* Stand-in for the user32 functions that the title-bar date forms of TrayFolder call,
    over X11 on the display the program runs on: a window handle is an X window id; the
    foreground window is the top-level window that holds the input focus; a window's text is its
    WM_NAME; the client rectangle is 0, 0, width, height; a window is iconic when WM_STATE says so. */
