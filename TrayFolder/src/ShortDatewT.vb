@@ -53,7 +53,7 @@ Public Class ShortDatewT
 
     End Sub
 
-    Private Sub ShortDatewMT_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ShortDatewT_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.WindowState = System.Windows.Forms.FormWindowState.Minimized
 
         ' GetWindowText copies at most 255 characters plus a terminator into this 256-character
