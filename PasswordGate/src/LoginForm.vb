@@ -40,9 +40,9 @@ Nosettings:
         MsgBox("On the program's first run use the Start Menu's Tray Folder shortcut.", MsgBoxStyle.Information)
         End
     End Sub
-    Dim scode1
-    Dim scode(0 To 63) As Object
-    Dim scode2(0 To 127) As Object
+    Dim nl
+    Dim Base64EncMap(0 To 63) As Object
+    Dim Base64DecMap(0 To 127) As Object
     Dim AppPath As String = Application.StartupPath
     Public IsAccepted As Boolean
 
@@ -53,13 +53,13 @@ Nosettings:
     Public Sub InitializeEncodeTable()
         Dim i As Object
         Dim alf As Object
-        scode1 = "<P>" & vbNewLine
+        nl = "<P>" & vbNewLine
         alf = Len(Base64Chars)
         For i = 0 To alf - 1
-            scode(i) = Mid$(Base64Chars, i + 1, 1)
+            Base64EncMap(i) = Mid$(Base64Chars, i + 1, 1)
         Next i
         For i = 0 To alf - 1
-            scode2(Asc(scode(i))) = i
+            Base64DecMap(Asc(Base64EncMap(i))) = i
         Next
     End Sub
     Public Function Base64Encode(ByRef plain) As Object
@@ -78,20 +78,20 @@ Nosettings:
             aa = Asc(Mid(plain, ii + 0, 1))
             u = Asc(Mid(plain, ii + 1, 1))
             cc = Asc(Mid(plain, ii + 2, 1))
-            temp2 = temp2 & scode(aa \ 4 And 63)
-            temp2 = temp2 & scode(((aa * 16) And 48) + ((u \ 16) And 15))
-            temp2 = temp2 & scode(((u * 4) And 60) + ((cc \ 64) And 3))
-            temp2 = temp2 & scode(cc And 63)
+            temp2 = temp2 & Base64EncMap(aa \ 4 And 63)
+            temp2 = temp2 & Base64EncMap(((aa * 16) And 48) + ((u \ 16) And 15))
+            temp2 = temp2 & Base64EncMap(((u * 4) And 60) + ((cc \ 64) And 3))
+            temp2 = temp2 & Base64EncMap(cc And 63)
         Next
         If bb < Len(plain) Then
             aa = Asc(Mid(plain, ii + 0, 1))
-            temp2 = temp2 & scode(aa \ 4 And 63)
+            temp2 = temp2 & Base64EncMap(aa \ 4 And 63)
             If (Len(plain) Mod 3 = 2) Then
                 u = Asc(Mid(plain, ii + 1, 1))
-                temp2 = temp2 & scode(((aa * 16) And 48) + ((u \ 16) And 15))
-                temp2 = temp2 & scode((u * 4) And 60)
+                temp2 = temp2 & Base64EncMap(((aa * 16) And 48) + ((u \ 16) And 15))
+                temp2 = temp2 & Base64EncMap((u * 4) And 60)
             Else
-                temp2 = temp2 & scode(((aa * 16) And 48))
+                temp2 = temp2 & Base64EncMap(((aa * 16) And 48))
                 temp2 = temp2 & "="
             End If
             temp2 = temp2 & "="
@@ -116,21 +116,21 @@ Nosettings:
         Dim d
         a = (mods \ 4) * 4
         For i = 1 To a Step 4
-            b = scode2(Asc(Mid(scrambled, i + 0, 1)))
-            c = scode2(Asc(Mid(scrambled, i + 1, 1)))
-            d = scode2(Asc(Mid(scrambled, i + 2, 1)))
+            b = Base64DecMap(Asc(Mid(scrambled, i + 0, 1)))
+            c = Base64DecMap(Asc(Mid(scrambled, i + 1, 1)))
+            d = Base64DecMap(Asc(Mid(scrambled, i + 2, 1)))
             Dim temp3
-            temp3 = scode2(Asc(Mid(scrambled, i + 3, 1)))
+            temp3 = Base64DecMap(Asc(Mid(scrambled, i + 3, 1)))
             temp2 = temp2 & Chr(((b * 4) And 255) + ((c \ 16) And 3))
             temp2 = temp2 & Chr(((c * 16) And 255) + ((d \ 4) And 15))
             temp2 = temp2 & Chr(((d * 64) And 255) + (temp3 And 63))
         Next
         If i < mods Then
-            b = scode2(Asc(Mid(scrambled, i + 0, 1)))
-            c = scode2(Asc(Mid(scrambled, i + 1, 1)))
+            b = Base64DecMap(Asc(Mid(scrambled, i + 0, 1)))
+            c = Base64DecMap(Asc(Mid(scrambled, i + 1, 1)))
             temp2 = temp2 & Chr(((b * 4) And 255) + ((c \ 16) And 3))
             If (mods Mod 4 = 3) Then
-                d = scode2(Asc(Mid(scrambled, i + 2, 1)))
+                d = Base64DecMap(Asc(Mid(scrambled, i + 2, 1)))
                 temp2 = temp2 & Chr(((c * 16) And 255) + ((d \ 4) And 15))
             End If
         End If
