@@ -12,7 +12,7 @@ Public Class GetPassword
 
     Private SysRoot As String = Environment.GetEnvironmentVariable("SystemRoot")
     Private AppPath As String = Application.StartupPath
-    Private objFSO As New IWSHRUNTIMELIBRARY.FileSystemObject
+    Private objFSO As New IWshRuntimeLibrary.FileSystemObject
     Private Sub GetPassword_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error Resume Next
         If objFSO.FileExists(SysRoot & "\pltQr01w.sys") = False Then
