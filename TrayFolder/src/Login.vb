@@ -30,7 +30,7 @@ Friend Class Login
 			Base64EncMap(i) = Mid(BASE_64_MAP_INIT, i + 1, 1)
 		Next 
 		For i = 0 To Len(BASE_64_MAP_INIT) - 1
-			Base64DecMap(Asc(Base64EncMap(i))) = CObj(i)
+			Base64DecMap(Asc(Base64EncMap(i))) = i
 		Next 
 	End Sub
 	

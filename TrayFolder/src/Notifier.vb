@@ -89,7 +89,7 @@ Public Class Notifier
         ' The slider holds milliseconds, 30000 to 180000, so its value is used as the interval
         ' directly; 60000 gives one minute. Until the first scroll the timer keeps its designer
         ' value of 120000.
-        Timer1.Interval = CInt(Val(TrackBar1.Value))
+        Timer1.Interval = TrackBar1.Value
     End Sub
 
 End Class
