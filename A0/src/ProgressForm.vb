@@ -1,6 +1,6 @@
 ''' <summary>
-''' The progress window that MainForm.UnInstallTF shows while it works; ProgressBar1 runs from 0 to
-''' 100.
+''' The progress window that MainForm.UnInstallTF shows while it works; ProgressBar1 runs
+''' from 0 to 100.
 ''' </summary>
 Public Class ProgressForm
     Inherits System.Windows.Forms.Form
